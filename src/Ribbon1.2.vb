@@ -290,6 +290,136 @@ Partial Public Class Ribbon1
 
     End Sub
 
+    Private Sub ButtonStReset_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonStReset.Click
+        Dim xlWS As Excel.Worksheet
+        Dim strSheetName As String
+        Try
+            xlWS = Globals.ThisWorkbook.Application.ActiveSheet
+            strSheetName = xlWS.Name
+            If strSheetName = "計算シート2D" Or strSheetName = "計算シートFx" Or strSheetName = "計算シートLines" Then
+                ResetSheet()
+            Else
+                MessageBox.Show(" 計算シート2D、計算シートFx　または　計算シートLines　シートを選択して下さい。 ")
+            End If
+        Catch ex As Exception
+            MessageBox.Show("シートのリセットで予期しないエラーが発生しました。[" & ex.Message & "]")
+        End Try
+
+    End Sub
+
+    Private Sub ResetSheet()
+        Dim xlWS As Excel.Worksheet
+        Dim Shp As Excel.Shape
+        Dim iRowEnd, i, j, k As Integer
+
+        xlWS = Globals.ThisWorkbook.Application.ActiveSheet
+        '図形をすべて消去
+        For Each Shp In xlWS.Shapes
+            Shp.Delete()
+        Next Shp
+        ' OutCellErr marks rows up to the last row the sheet's readers reach.
+        If xlWS.Name = "計算シート2D" Then
+            iRowEnd = Math.Max(iRowPt_2D, iRowElm_2D)
+        ElseIf xlWS.Name = "計算シートFx" Then
+            iRowEnd = 53
+        Else
+            iRowEnd = 67
+        End If
+        'エラー表示("NG "とメッセージ)を消去し、行の文字色を黒に戻す
+        For i = 1 To iRowEnd
+            For j = 1 To 16
+                If CStr(xlWS.Cells(i, j).Value) = "NG " Then
+                    xlWS.Cells(i, j) = ""
+                    xlWS.Cells(i, j + 1) = ""
+                    For k = 1 To 16
+                        xlWS.Cells(i, k).Font.Color = RGB(0, 0, 0)
+                    Next k
+                End If
+            Next j
+        Next i
+
+    End Sub
+
+    '計算シートの確認、初期設定とライセンス認証；続けて計算してよいときTrue
+    Private Function ChekSheet(ByVal strSheet As String, ByVal IniSetX As Action) As Boolean
+        Dim xlWS As Excel.Worksheet
+
+        xlWS = Globals.ThisWorkbook.Application.ActiveSheet
+        If xlWS.Name <> strSheet Then
+            MessageBox.Show(" " & strSheet & "　シートを選択して下さい。 ")
+            Return False
+        End If
+        IniSet()
+        IniSetX()
+        ChekLicense()
+        Return iLicense = 0
+
+    End Function
+
+    Private Sub Exec_2D()
+        Try
+            If ChekSheet("計算シート2D", AddressOf IniSet_2D) Then Calc_2D()
+        Catch ex As Exception
+            MessageBox.Show("2Dの実行で予期しないエラーが発生しました。[" & ex.Message & "]")
+        End Try
+
+    End Sub
+
+    Private Sub Calc_2D()
+
+        ResetSheet()
+        InMain_2D()
+        If iErr <> 0 Then
+            Exit Sub
+        End If
+        CreateCopyElem_2D()
+        If iErr <> 0 Then
+            Exit Sub
+        End If
+        Dwg_2D()
+
+    End Sub
+
+    Private Sub Exec_Fx()
+        Try
+            If ChekSheet("計算シートFx", AddressOf IniSet_Fx) Then Calc_Fx()
+        Catch ex As Exception
+            MessageBox.Show("Fxの実行で予期しないエラーが発生しました。[" & ex.Message & "]")
+        End Try
+
+    End Sub
+
+    Private Sub Calc_Fx()
+
+        ResetSheet()
+        InMain_Fx()
+        If iErr <> 0 Then
+            Exit Sub
+        End If
+        DwgFx()
+
+    End Sub
+
+    Private Sub Exec_Lines()
+        Try
+            If ChekSheet("計算シートLines", AddressOf IniSet_Lines) Then Calc_Lines()
+        Catch ex As Exception
+            MessageBox.Show("Linesの実行で予期しないエラーが発生しました。[" & ex.Message & "]")
+        End Try
+
+    End Sub
+
+    Private Sub Calc_Lines()
+
+        ResetSheet()
+        InMain_Lines()
+        If iErr <> 0 Then
+            Exit Sub
+        End If
+        Dwg_Lines()
+
+    End Sub
+
     Private Sub IniSet_2D()
         Dim ComN1, ComN2 As Integer
 

@@ -12,10 +12,6 @@ Partial Public Class Ribbon1
 
     'Normal Global Variables
     ''' <summary>
-    ''' Caps drawn elements plus element and point labels together.
-    ''' </summary>
-    Const MaxElm_2D As Int32 = 5000   '2D_Max.ElmNo.
-    ''' <summary>
     ''' Sample steps per equation. The sample arrays need index 0..500.
     ''' </summary>
     Const MaxPt_Fx As Int32 = 500     'Fx_Max.Pt.No.for AutoScale
@@ -449,6 +445,74 @@ Partial Public Class Ribbon1
         Catch ex As Exception
             'Error Message and Stop
             MessageBox.Show("入力処理(Fx)で予期しないエラーが発生しました。[" & ex.Message & "]")
+            iErr = iErr + 1 'Error Count
+        End Try
+    End Sub
+    '
+    Private Sub InFunction_Fx()
+        '
+        Dim wsA As Excel.Worksheet
+        '
+        Dim Rec(5) As String
+        Dim iRec, i, m0 As Int32
+        '
+        Try
+            wsA = CType(Globals.ThisWorkbook.Application.ActiveSheet, Excel.Worksheet)
+            '
+            '式データの入力　B:凡例の式　C:yのべき数　D:xの関数式(xはG列)　E:太さ　F:色番号
+            For iRec = 44 To 53
+                For i = 2 To 6
+                    Rec(i - 1) = Trim(CStr(wsA.Cells(iRec, i).Value))
+                Next i
+                If Rec(1) & Rec(2) & Rec(3) & Rec(4) & Rec(5) = "" Then
+                ElseIf Left(StrConv(Rec(1), vbNarrow), 1) = "'" Then
+                ElseIf UCase(StrConv(Rec(1), vbNarrow)) = "/END" Then
+                    Exit For
+                Else
+                    m0 = iErr
+                    '
+                    If Rec(1) = "" Then OutCellErr(iRec, 2, "式を入力して下さい。 ")
+                    If Rec(2) <> "" Then
+                        If Not IsNumeric(Rec(2)) Then
+                            OutCellErr(iRec, 3, "数値を入力して下さい。 ")
+                        ElseIf Val(Rec(2)) <> 1 And Val(Rec(2)) <> 2 Then
+                            OutCellErr(iRec, 3, "yのべき数は1か2を入力して下さい。 ")
+                        End If
+                    End If
+                    If Rec(3) = "" Then OutCellErr(iRec, 4, "xの関数式を入力して下さい。 ")
+                    If Rec(4) <> "" And Not IsNumeric(Rec(4)) Then
+                        OutCellErr(iRec, 5, "数値を入力して下さい。 ")
+                    ElseIf Val(Rec(4)) < 0 Then
+                        OutCellErr(iRec, 5, "太さは0以上の数値を入力して下さい。 ")
+                    End If
+                    If Rec(5) <> "" Then
+                        If Not IsNumeric(Rec(5)) Then
+                            OutCellErr(iRec, 6, "数値を入力して下さい。 ")
+                        ElseIf Val(Rec(5)) < 0 Then
+                            OutCellErr(iRec, 6, "色番号は0以上の数値を入力して下さい。 ")
+                        ElseIf Val(Rec(5)) > 6 Then
+                            OutCellErr(iRec, 6, "色番号は6以下の数値を入力して下さい。 ")
+                        End If
+                    End If
+                    '
+                    If iErr = m0 Then
+                        nEq_Fx = nEq_Fx + 1
+                        If nEq_Fx > MaxEq_Fx Then
+                            OutCellErr(iRec, 2, "式の数が最大値　" & Str(MaxEq_Fx) & "　を超えました。")
+                            Exit Sub
+                        End If
+                        iRow_Fx(nEq_Fx) = iRec
+                        Equation_Fx(nEq_Fx) = Rec(1)
+                        ' A blank power means y = f(x).
+                        Pwofn(nEq_Fx) = If(Rec(2) = "", 1, Val(Rec(2)))
+                        Thk_Fx(nEq_Fx) = Val(Rec(4))
+                        Cor_Fx(nEq_Fx) = Val(Rec(5))
+                    End If
+                End If
+            Next iRec
+        Catch ex As Exception
+            'Error Message and Stop
+            MessageBox.Show("入力処理(InFunction_Fx)で予期しないエラーが発生しました。[" & ex.Message & "]")
             iErr = iErr + 1 'Error Count
         End Try
     End Sub
