@@ -9,6 +9,9 @@ Public Class Dialogs
     Private ReadOnly inputs As Queue(Of String)
     Private ReadOnly handled As New HashSet(Of Form)
 
+    ''' <summary>The Dialogs answering now, if any.</summary>
+    Public Shared Property Current As Dialogs
+
     ''' <summary>The texts of the message boxes shown, in order.</summary>
     Public ReadOnly Property Messages As New List(Of String)
     ''' <summary>The swatch clicked in a colour dialog, and its colour.</summary>
@@ -23,6 +26,7 @@ Public Class Dialogs
         inputs = New Queue(Of String)(inputTexts)
         AddHandler timer.Tick, AddressOf Answer
         timer.Start()
+        Current = Me
     End Sub
 
     Private Sub Answer(sender As Object, e As EventArgs)
@@ -50,5 +54,6 @@ Public Class Dialogs
 
     Public Sub Dispose() Implements IDisposable.Dispose
         timer.Dispose()
+        Current = Nothing
     End Sub
 End Class

@@ -73,11 +73,36 @@ Public Module Host
     ''' <summary>Calls a private Sub of the ribbon, e.g. IniSet_2D.</summary>
     Public Sub Invoke(name As String, ParamArray args As Object())
         Dim method = GetType(Ribbon1).GetMethod(name, Flags)
-        Try
-            method.Invoke(Ribbon, args)
-        Catch ex As TargetInvocationException
-            Throw ex.InnerException
-        End Try
+        Answered(Sub()
+                     Try
+                         method.Invoke(Ribbon, args)
+                     Catch ex As TargetInvocationException
+                         Throw ex.InnerException
+                     End Try
+                 End Sub)
+    End Sub
+
+    ''' <summary>The user clicks the ribbon button.</summary>
+    Public Sub Click(name As String)
+        Answered(Sub() CType(Control(name), RibbonButton).PerformClick())
+    End Sub
+
+    ''' <summary>The user chooses the item of the ribbon drop-down.</summary>
+    Public Sub Choose(name As String, item As String)
+        Answered(Sub() CType(Control(name), RibbonDropDown).PerformSelect(item))
+    End Sub
+
+    ''' <summary>Runs the action; outside a test's own Dialogs, a message box fails the test
+    ''' instead of waiting for a user.</summary>
+    Private Sub Answered(action As Action)
+        If Dialogs.Current IsNot Nothing Then
+            action()
+            Return
+        End If
+        Using answers As New Dialogs()
+            action()
+            Assert.Empty(answers.Messages)
+        End Using
     End Sub
 
     Public Function Field(name As String) As Object
@@ -85,7 +110,7 @@ Public Module Host
     End Function
 
     Public Function Control(name As String) As RibbonControl
-        Return CType(GetType(Ribbon1).GetField(name, Flags).GetValue(Ribbon), RibbonControl)
+        Return CType(GetType(Ribbon1).GetProperty(name, Flags).GetValue(Ribbon), RibbonControl)
     End Function
 
     Public Function Shapes(sheet As Worksheet) As List(Of Shape)
