@@ -33,8 +33,9 @@ Namespace Microsoft.Office.Interop.Excel
         Private ReadOnly book As XLWorkbook
         Private ReadOnly sheets As New List(Of Worksheet)
 
+        Private ReadOnly fullName As String
+
         Public ReadOnly Property Application As Application = New Application()
-        Public Property FullName As String
 
         ''' <summary>Opens an .xlsx file; its first sheet becomes the active one.</summary>
         Public Shared Function Open(Filename As String) As Workbook
@@ -42,8 +43,8 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         Private Sub New(path As String)
-            FullName = IO.Path.GetFullPath(path)
-            book = New XLWorkbook(FullName)
+            fullName = IO.Path.GetFullPath(path)
+            book = New XLWorkbook(fullName)
             For Each ws As IXLWorksheet In book.Worksheets
                 sheets.Add(New Worksheet(Me, ws))
             Next
@@ -59,23 +60,18 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         Public Sub Save()
-            book.SaveAs(FullName)
-        End Sub
-
-        Public Sub SaveAs(Filename As String)
-            FullName = IO.Path.GetFullPath(Filename)
-            Save()
+            book.SaveAs(fullName)
         End Sub
     End Class
 
     Public Class Worksheet
         Private ReadOnly xlSheet As IXLWorksheet
+        Private ReadOnly parentBook As Workbook
 
-        Public ReadOnly Property Parent As Workbook
         Public ReadOnly Property Shapes As New Shapes()
 
         Friend Sub New(book As Workbook, sheet As IXLWorksheet)
-            Parent = book
+            parentBook = book
             xlSheet = sheet
         End Sub
 
@@ -105,7 +101,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Public Sub Activate()
-            Parent.Application.Activate(Me)
+            parentBook.Application.Activate(Me)
         End Sub
     End Class
 

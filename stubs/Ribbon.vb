@@ -11,12 +11,6 @@ Namespace Microsoft.Office.Tools.Ribbon
 
     Public Class RibbonControlEventArgs
         Inherits EventArgs
-
-        Public ReadOnly Property Control As RibbonControl
-
-        Public Sub New(source As RibbonControl)
-            Control = source
-        End Sub
     End Class
 
     Public Class RibbonUIEventArgs
@@ -24,7 +18,6 @@ Namespace Microsoft.Office.Tools.Ribbon
     End Class
 
     Public Enum RibbonControlIdType
-        Custom = 0
         Office = 1
     End Enum
 
@@ -139,7 +132,7 @@ Namespace Microsoft.Office.Tools.Ribbon
 
         ''' <summary>The user clicks the button.</summary>
         Public Sub PerformClick()
-            RaiseEvent Click(Me, New RibbonControlEventArgs(Me))
+            RaiseEvent Click(Me, New RibbonControlEventArgs())
         End Sub
     End Class
 
@@ -159,7 +152,7 @@ Namespace Microsoft.Office.Tools.Ribbon
             Dim item = Items.First(Function(i) i.Label = label)
             If item Is SelectedItem Then Return
             SelectedItem = item
-            RaiseEvent SelectionChanged(Me, New RibbonControlEventArgs(Me))
+            RaiseEvent SelectionChanged(Me, New RibbonControlEventArgs())
         End Sub
     End Class
 

@@ -20,7 +20,9 @@ Namespace Microsoft.VisualStudio.Tools.Applications.Runtime
     End Class
 
     Public NotInheritable Class CustomizationHost
-        Public ReadOnly Property HostItems As New List(Of HostItemBase)
+        Private ReadOnly HostItems As New List(Of HostItemBase)
+
+        ''' <summary>The ribbons built, in the order the workbook handed them over.</summary>
         Public ReadOnly Property Ribbons As New List(Of RibbonBase)
 
         Private Sub New()
