@@ -43,6 +43,16 @@ Public Class SheetTests
     End Sub
 
     <Fact>
+    Public Sub AJobAsksForItsOwnSheetBeforeTheLicence()
+        Dim sheet = TwoDTests.Sheet2D()
+        Using answers As New Dialogs(EmptyFolder())
+            Click("ButtonFx")
+            Assert.Equal({" 計算シートFx　シートを選択して下さい。 "}, answers.Messages)
+        End Using
+        Assert.Equal(0, sheet.Shapes.Count)
+    End Sub
+
+    <Fact>
     Public Sub WithoutALicenceFileTheJobDrawsNothingAndChangesNoCell()
         Dim sheet = TwoDTests.Sheet2D()
         Dim before = Snapshot(sheet)
