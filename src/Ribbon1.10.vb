@@ -21,6 +21,7 @@ Partial Public Class Ribbon1
         Dim sRad As String = ""
         Dim sRot As String = ""
         Dim sH As String
+        Dim DxfFile As System.IO.StreamWriter = Nothing
 
         Try
 
@@ -43,6 +44,7 @@ Partial Public Class Ribbon1
             'Dxfファイルオープン
             Do
                 FName = InputBox("C:\DxfData\File1のようにパスとファイル名を指定してください。", "Dxfファイル名の指定")
+                If FName = "" Then Exit Sub
                 If UCase(Right(FName, 4)) = ".DXF" Then
                     MessageBox.Show("拡張子　.Dxf　は不要です。")
                     Exit Sub
@@ -63,8 +65,8 @@ Partial Public Class Ribbon1
                 End If
             Loop
             ' FileMode.Create overwrites an existing file, which is why overwriting is confirmed
-            ' above.
-            Dim DxfFile As New System.IO.StreamWriter(New System.IO.FileStream(DriveName, System.IO.FileMode.Create))
+            ' above. The text is Shift-JIS, the code page that $DWGCODEPAGE declares.
+            DxfFile = New System.IO.StreamWriter(New System.IO.FileStream(DriveName, System.IO.FileMode.Create), System.Text.Encoding.GetEncoding(932))
             MessageBox.Show("Dxfファイル" & DriveName & "を作成します。AutoCadのVer.は、Release12J　です。")
 
             '共通レイヤーなどの出力
@@ -218,11 +220,11 @@ Partial Public Class Ribbon1
                     Else
                         DxfFile.WriteLine("  8" & vbCrLf & "LY" & Trim(Str(Cor_2D(n))))
                     End If
-                    If LnKd_2D(n) = "実" Then
+                    If Left(LnKd_2D(n), 1) = "実" Then
                         DxfFile.WriteLine("  6" & vbCrLf & "Continuous")                   '　作図線要素の設定
-                    ElseIf LnKd_2D(n) = "破" Then
+                    ElseIf Left(LnKd_2D(n), 1) = "破" Then
                         DxfFile.WriteLine("  6" & vbCrLf & "DASHED2")
-                    ElseIf LnKd_2D(n) = "鎖" Then
+                    ElseIf Left(LnKd_2D(n), 1) = "鎖" Then
                         DxfFile.WriteLine("  6" & vbCrLf & "CENTER1")
                     End If
                     ' Colour 256 means BYLAYER, so each entity takes its colour from its layer.
@@ -259,11 +261,11 @@ Partial Public Class Ribbon1
                         Else
                             DxfFile.WriteLine("  8" & vbCrLf & "LY" & Trim(Str(Cor_2D(n))))
                         End If
-                        If LnKd_2D(n) = "実" Then
+                        If Left(LnKd_2D(n), 1) = "実" Then
                             DxfFile.WriteLine("  6" & vbCrLf & "Continuous")
-                        ElseIf LnKd_2D(n) = "破" Then
+                        ElseIf Left(LnKd_2D(n), 1) = "破" Then
                             DxfFile.WriteLine("  6" & vbCrLf & "DASHED2")
-                        ElseIf LnKd_2D(n) = "鎖" Then
+                        ElseIf Left(LnKd_2D(n), 1) = "鎖" Then
                             DxfFile.WriteLine("  6" & vbCrLf & "CENTER1")
                         End If
                         '
@@ -291,12 +293,12 @@ Partial Public Class Ribbon1
                     Else
                         DxfFile.WriteLine("  8" & vbCrLf & "LY" & Trim(Str(Cor_2D(n))))
                     End If
-                    If LnKd_2D(n) = "実" Then                                                  '　作図線要素の設定
+                    If Left(LnKd_2D(n), 1) = "実" Then                                                  '　作図線要素の設定
                         DxfFile.WriteLine("  6" & vbCrLf & "Continuous")
-                    ElseIf LnKd_2D(n) = "破" Then
-                        DxfFile.WriteLine("  6" & vbCrLf & "ACAD_ISO02W100")
-                    ElseIf LnKd_2D(n) = "鎖" Then
-                        DxfFile.WriteLine("  6" & vbCrLf & "ACAD_ISO04W100")
+                    ElseIf Left(LnKd_2D(n), 1) = "破" Then
+                        DxfFile.WriteLine("  6" & vbCrLf & "DASHED2")
+                    ElseIf Left(LnKd_2D(n), 1) = "鎖" Then
+                        DxfFile.WriteLine("  6" & vbCrLf & "CENTER1")
                     End If
                     DxfFile.WriteLine(" 62" & vbCrLf & "  256")                   '　制御色情報はＰＭのレイヤー情報を使用する場合に設定
                     '
@@ -352,6 +354,7 @@ Partial Public Class Ribbon1
             MessageBox.Show("Dxfファイル：" & DriveName & "　への出力が正常に終了しました。")
             Exit Sub
         Catch EX As System.Exception
+            If DxfFile IsNot Nothing Then DxfFile.Close()
             MessageBox.Show("Dxfファイル作成で予期しないエラーが発生しました。[" & EX.Message & "]")
         End Try
 
@@ -404,7 +407,7 @@ Partial Public Class Ribbon1
         'Dxfファイルの１行と２行を１行目として書き込む
         '
         Dim Drive1 = "F:\TES12JJW.dxf"
-        Dim Drive2 = "F:\TES12JJW.txt　"
+        Dim Drive2 = "F:\TES12JJW.txt"
 
         If File.Exists(Drive1) = False Then
             MessageBox.Show("入力ファイル　" & Drive1 & "　がありません。")

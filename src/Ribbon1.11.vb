@@ -167,7 +167,7 @@ Partial Public Class Ribbon1
         Rdxf(130) = 0 : Gdxf(130) = 255 : Bdxf(130) = 255
         Rdxf(131) = 127 : Gdxf(131) = 255 : Bdxf(131) = 255
         Rdxf(132) = 0 : Gdxf(132) = 204 : Bdxf(132) = 204
-        Rdxf(133) = 102 : Gdxf(133) = 178 : Bdxf(133) = 204
+        Rdxf(133) = 102 : Gdxf(133) = 204 : Bdxf(133) = 204
         Rdxf(134) = 0 : Gdxf(134) = 152 : Bdxf(134) = 152
         Rdxf(135) = 76 : Gdxf(135) = 152 : Bdxf(135) = 152
         Rdxf(136) = 0 : Gdxf(136) = 127 : Bdxf(136) = 127
@@ -178,7 +178,7 @@ Partial Public Class Ribbon1
         Rdxf(140) = 0 : Gdxf(140) = 191 : Bdxf(140) = 255
         Rdxf(141) = 127 : Gdxf(141) = 223 : Bdxf(141) = 255
         Rdxf(142) = 0 : Gdxf(142) = 153 : Bdxf(142) = 204
-        Rdxf(143) = 102 : Gdxf(143) = 204 : Bdxf(143) = 204
+        Rdxf(143) = 102 : Gdxf(143) = 178 : Bdxf(143) = 204
         Rdxf(144) = 0 : Gdxf(144) = 114 : Bdxf(144) = 152
         Rdxf(145) = 76 : Gdxf(145) = 133 : Bdxf(145) = 152
         Rdxf(146) = 0 : Gdxf(146) = 95 : Bdxf(146) = 127

@@ -168,11 +168,10 @@ Partial Public Class Ribbon1
                         End If
                     Next
 
-                    ' After the loop j is 5, so this error is attached to column 5 of row 29. The
-                    ' test also runs when both cells are blank, so Regx must already hold xs < xe
-                    ' or the row is flagged.
+                    ' The error is attached to xe in column 4 of row 29. The test also runs when both
+                    ' cells are blank, so Regx must already hold xs < xe or the row is flagged.
                     If Regx(2) <= Regx(1) Then         '
-                        Call OutCellErr(i, j, "xs<xeとして下さい。")
+                        Call OutCellErr(i, 4, "xs<xeとして下さい。")
                     End If
 
                     '*******************************

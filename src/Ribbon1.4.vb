@@ -104,8 +104,8 @@ Partial Public Class Ribbon1
                         End If
                     End If
 
-                    If Rec(2) <> "直線" And Rec(2) <> "曲線" And _
-                    Rec(2) <> "円" And Rec(2) <> "テキスト" Then
+                    If Rec(2) = "直線" Or Rec(2) = "曲線" Or _
+                    Rec(2) = "円" Then
                         If Rec(6) <> "" And Not IsNumeric(Rec(6)) Then
                             OutCellErr(iRec, 12, "数値を入力して下さい。 ")
                         ElseIf Val(Rec(6)) < 0 Then

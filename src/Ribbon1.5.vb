@@ -167,94 +167,90 @@ Partial Public Class Ribbon1
         ' The corners of a unit square, multiplied by the radius, give the circle's bounding box.
         Py(1) = 1 : Py(2) = 1 : Py(3) = -1 : Py(4) = -1
         If iPss = 1 Then
-            ' Bounds are recomputed only when the scale is 0 on entry. Otherwise xMin..yMax keep
-            ' values from an earlier call, and DwgFx still reads yMin and yMax.
-            If Scale(1, iPss) = 0.0 Then
-                'Initialize Total Data(MinX,MaxX,MinY,MaxY)
-                xMin = 1.0E+100 : xMax = -1.0E+100
-                yMin = 1.0E+100 : yMax = -1.0E+100
-                'Coord.Data of Element
-                For i = 1 To nElm_2D
-                    If KofE_2D(i) <> ("円") Then
-                        For j = 1 To 3
-                            ' Scanning stops at the first zero point index, so later connections
-                            ' of that element are not counted.
-                            If iCon_2D(j, i) = 0 Then Exit For
-                            '**Coord.Store of Element from nth Pt**
-                            x = PtX_2D(CType(iCon_2D(j, i), Int32))
-                            y = PtY_2D(CType(iCon_2D(j, i), Int32))
-                            '**Store Max.&Min. Value of Coord**                          'Xmin, Ymin, Xmax, Ymax in Data
-                            'Min. Value
-                            If xMin > x Then xMin = x                                    'Xmin.
-                            If yMin > y Then yMin = y                                    'Ymin.
-                            'Max. Value
-                            If xMax < x Then xMax = x                                    'Xmax.
-                            If yMax < y Then yMax = y                                    'Ymax.
-                        Next j
-                    Else
-                        'Circumscribed Rectangle
-                        For j = 1 To 4
-                            '**Coord.Store of Element from nth Pt**
-                            x = PtX_2D(CType(iCon_2D(1, i), Int32)) + Px(j) * Rad_2D(i)
-                            y = PtY_2D(CType(iCon_2D(1, i), Int32)) + Py(j) * Rad_2D(i)
-                            '**Store Max.&Min. Value of Coord**                          'Xmin, Ymin, Xmax, Ymax in Data
-                            'Min. Value
-                            If xMin > x Then xMin = x                                    'Xmin.
-                            If yMin > y Then yMin = y                                    'Ymin.
-                            'Max. Value
-                            If xMax < x Then xMax = x                                    'Xmax.
-                            If yMax < y Then yMax = y                                    'Ymax.
-                        Next j
-                    End If
-                Next i
-            End If
+            ' Bounds are recomputed even when the scale is given, because DwgFx reads yMin and
+            ' yMax and OutDxf all four.
+            'Initialize Total Data(MinX,MaxX,MinY,MaxY)
+            xMin = 1.0E+100 : xMax = -1.0E+100
+            yMin = 1.0E+100 : yMax = -1.0E+100
+            'Coord.Data of Element
+            For i = 1 To nElm_2D
+                If KofE_2D(i) <> ("円") Then
+                    For j = 1 To 3
+                        ' Scanning stops at the first zero point index, so later connections
+                        ' of that element are not counted.
+                        If iCon_2D(j, i) = 0 Then Exit For
+                        '**Coord.Store of Element from nth Pt**
+                        x = PtX_2D(CType(iCon_2D(j, i), Int32))
+                        y = PtY_2D(CType(iCon_2D(j, i), Int32))
+                        '**Store Max.&Min. Value of Coord**                          'Xmin, Ymin, Xmax, Ymax in Data
+                        'Min. Value
+                        If xMin > x Then xMin = x                                    'Xmin.
+                        If yMin > y Then yMin = y                                    'Ymin.
+                        'Max. Value
+                        If xMax < x Then xMax = x                                    'Xmax.
+                        If yMax < y Then yMax = y                                    'Ymax.
+                    Next j
+                Else
+                    'Circumscribed Rectangle
+                    For j = 1 To 4
+                        '**Coord.Store of Element from nth Pt**
+                        x = PtX_2D(CType(iCon_2D(1, i), Int32)) + Px(j) * Rad_2D(i)
+                        y = PtY_2D(CType(iCon_2D(1, i), Int32)) + Py(j) * Rad_2D(i)
+                        '**Store Max.&Min. Value of Coord**                          'Xmin, Ymin, Xmax, Ymax in Data
+                        'Min. Value
+                        If xMin > x Then xMin = x                                    'Xmin.
+                        If yMin > y Then yMin = y                                    'Ymin.
+                        'Max. Value
+                        If xMax < x Then xMax = x                                    'Xmax.
+                        If yMax < y Then yMax = y                                    'Ymax.
+                    Next j
+                End If
+            Next i
 '=========================================================
         ElseIf iPss = 2 Then
-            If Scale(1, iPss) = 0.0 Then
-                'Initialize Total Data(MinX,MaxX,MinY,MaxY)
-                xMin = 1.0E+100 : xMax = -1.0E+100
-                yMin = 1.0E+100 : yMax = -1.0E+100
-                ' The X range comes from Regx only, never from curve points.
-                For IPt = 1 To 2
-                    x = Regx(IPt) : y = Regy(IPt)
-                    '**Store Max.&Min. Value of Coord**                                 'Xmin, Ymin, Xmax, Ymax in Data
+            'Initialize Total Data(MinX,MaxX,MinY,MaxY)
+            xMin = 1.0E+100 : xMax = -1.0E+100
+            yMin = 1.0E+100 : yMax = -1.0E+100
+            ' The X range comes from Regx only, never from curve points.
+            For IPt = 1 To 2
+                x = Regx(IPt) : y = Regy(IPt)
+                '**Store Max.&Min. Value of Coord**                                 'Xmin, Ymin, Xmax, Ymax in Data
+                'Min. Value
+                If xMin > x Then xMin = x                                           'Xmin.
+                'Max. Value
+                If xMax < x Then xMax = x                                           'Xmax.
+                '
+                '----ymin/ymax check by pwofn(which is user define)----
+                If Regy(1) <> 0 Or Regy(2) <> 0 Then
+                    '**Store Max.&Min. Value of Coord**                             'Xmin, Ymin, Xmax, Ymax in Data
                     'Min. Value
-                    If xMin > x Then xMin = x                                           'Xmin.
+                    If yMin > y Then yMin = y                                       'Ymin.
                     'Max. Value
-                    If xMax < x Then xMax = x                                           'Xmax.
-                    '
-                    '----ymin/ymax check by pwofn(which is user define)----
-                    If Regy(1) <> 0 Or Regy(2) <> 0 Then
-                        '**Store Max.&Min. Value of Coord**                             'Xmin, Ymin, Xmax, Ymax in Data
-                        'Min. Value
-                        If yMin > y Then yMin = y                                       'Ymin.
-                        'Max. Value
-                        If yMax < y Then yMax = y                                       'Ymax.
-                    End If
-                Next IPt
-                '----if ymin/ymax <>0 then, Initial value of ymin&ymax Scale(1,iPss) should be defined by user----
-                'If not, should be defined by fx
-                If Regy(1) = 0 And Regy(2) = 0 Then
-                    ' Sample index 0 is not scanned here.
-                    For i = 1 To nEq_Fx
-                        For j = 1 To MaxPt_Fx
-                            If OFlg1_Fx(i, j) <> 0 Then
-                                y = PtY1_Fx(i, j)
-                                'Min. Value
-                                If yMin > y Then yMin = y
-                                'Max. Value
-                                If yMax < y Then yMax = y
-                            End If
-                            If OFlg2_Fx(i, j) <> 0 Then
-                                y = PtY2_Fx(i, j)
-                                'Min. Value
-                                If yMin > y Then yMin = y
-                                'Max. Value
-                                If yMax < y Then yMax = y
-                            End If
-                        Next j
-                    Next i
+                    If yMax < y Then yMax = y                                       'Ymax.
                 End If
+            Next IPt
+            '----if ymin/ymax <>0 then, Initial value of ymin&ymax Scale(1,iPss) should be defined by user----
+            'If not, should be defined by fx
+            If Regy(1) = 0 And Regy(2) = 0 Then
+                ' Sample index 0 is not scanned here.
+                For i = 1 To nEq_Fx
+                    For j = 1 To MaxPt_Fx
+                        If OFlg1_Fx(i, j) <> 0 Then
+                            y = PtY1_Fx(i, j)
+                            'Min. Value
+                            If yMin > y Then yMin = y
+                            'Max. Value
+                            If yMax < y Then yMax = y
+                        End If
+                        If OFlg2_Fx(i, j) <> 0 Then
+                            y = PtY2_Fx(i, j)
+                            'Min. Value
+                            If yMin > y Then yMin = y
+                            'Max. Value
+                            If yMax < y Then yMax = y
+                        End If
+                    Next j
+                Next i
             End If
 '=========================================================
         ElseIf iPss = 3 Then
@@ -558,10 +554,9 @@ Partial Public Class Ribbon1
                     End If
                 Next j
                 ' A first pass over all samples only measures the y spread. D1 is 1/200 of its
-                ' power of ten: a spread of 37 gives n = 1 and D1 = 0.05. A constant result gives
-                ' Log10(0), and converting that to n throws, which ends the drawing through the
-                ' Catch.
-                n = Int(Math.Log10(Math.Abs(Day - Dat)))
+                ' power of ten: a spread of 37 gives n = 1 and D1 = 0.05. A constant result has no
+                ' spread and takes n = 0.
+                If Day <> Dat Then n = Int(Math.Log10(Math.Abs(Day - Dat))) Else n = 0
                 D1 = 10 ^ n / 200
                 '
                 For j = 0 To MaxPt_Fx
@@ -675,11 +670,11 @@ l_New:
                 Dax = Scalx
             Else
                 ' The step is the leading digit times 10^n, divided by 10: LenX = 37 gives n = 1
-                ' and a step of 3. Assigning to the Int32 k rounds to nearest, so 38/3 gives 13
-                ' ticks and the last one lands at 39.
+                ' and a step of 3. The tick count is truncated, so 38/3 gives 12 and the last
+                ' tick lands at 36.
                 n = Int(Math.Log10(LenX))
                 Dax = Int(LenX / 10 ^ n) * 10 ^ n / 10
-                k = LenX / Dax
+                k = Int(LenX / Dax)
             End If
             ' Ticks span ±cScale(1) data units, which is ±1 mm on paper.
             Py1(1) = -1.0 * cScale(1)
@@ -714,7 +709,7 @@ l_New:
                 ' A zero LenY gives Log10(0), and the conversion to n throws into the Catch.
                 n = Int(Math.Log10(LenY))
                 Dax = (Int(LenY / 10 ^ n) * 10 ^ n) / 10
-                k = LenY / Dax
+                k = Int(LenY / Dax)
             End If
             Px1(1) = -1.0 * cScale(1)
             Px1(2) = 1.0 * cScale(1)

@@ -231,7 +231,8 @@ Lp2Next:    End If
         eSheet = Globals.ThisWorkbook.Application.ActiveSheet
 
         ' H is ByRef, so the caller's value is converted to points in place. Calling again with
-        ' the same variable converts it a second time.
+        ' the same variable converts it a second time. DwgText takes the height in mm, so the
+        ' axis names get H back in mm.
         H = H / Dtpp
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
         'X軸(横軸)
@@ -252,7 +253,7 @@ Lp2Next:    End If
             .ForeColor.RGB = RGB(cCr(1), cCr(2), cCr(3))
         End With
         'X軸の矢印の表示
-        DwgText(1, (XL + 3) * cScale(1), 0, "x", 0#, (H * cScale(1)))
+        DwgText(1, (XL + 3) * cScale(1), 0, "x", 0#, (H * Dtpp * cScale(1)))
         ' The two arrowhead strokes run back 2·H from the tip and ±H sideways.
         With eSheet.Shapes.AddLine(sX(2), sY(2), (sX(2) - (2.0 * H)), (sY(2) - H)).Line
             '線幅と線の色の変更
@@ -281,7 +282,7 @@ Lp2Next:    End If
             .ForeColor.RGB = RGB(cCr(1), cCr(2), cCr(3))
         End With
         'Y軸の矢印の表示
-        DwgText(1, 0, (YL + 3) * cScale(1), "y", 0#, (H * cScale(1)))
+        DwgText(1, 0, (YL + 3) * cScale(1), "y", 0#, (H * Dtpp * cScale(1)))
         With eSheet.Shapes.AddLine(sX(2), sY(2), (sX(2) - H), (sY(2) + (2.0 * H))).Line
             '線幅と線の色の変更
             .Weight = cThk

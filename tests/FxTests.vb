@@ -43,6 +43,23 @@ Public Class FxTests
     End Sub
 
     <Fact>
+    Public Sub PlotsAConstantFunctionOnItsOwnYRangeAtAGivenScale()
+        SheetFx()
+        Invoke("IniSet_Fx")
+        Invoke("Calc_Fx")
+        Dim sheet = SheetFx("C24=0.05", "B45=", "C45=", "D45=", "F45=", "B44=y=3", "D44==0*G44+3")
+        Invoke("IniSet_Fx")
+        Invoke("Calc_Fx")
+
+        Assert.Equal(0, Field("iErr"))
+        ' The 500 segments of the plot and the last tick of the Y axis, which runs from 0 to 3
+        ' in steps of 0.3.
+        Assert.Equal(500 + 1, SegmentsOn(sheet, Function(x, y) Math.Abs(y - 3) < 0.001))
+        Assert.Contains("3", Texts(sheet))
+        Assert.Contains("2.7", Texts(sheet))
+    End Sub
+
+    <Fact>
     Public Sub MarksBadEquationRowsAndPlotsNothing()
         Dim sheet = SheetFx("C44=3", "B46=y=x", "B47=y=2x", "D47==2*G47", "B48=y=x^3", "D48==G48^3")
         Invoke("IniSet_Fx")

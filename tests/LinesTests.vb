@@ -33,6 +33,8 @@ Public Class LinesTests
         Assert.Equal(5.0, CDbl(Cell(sheet, "L61")), 9)
         Assert.Equal(8.0, CDbl(Cell(sheet, "M61")), 9)
         Assert.Equal(Math.Sqrt(18), CDbl(Cell(sheet, "N61")), 9)
+        ' The axis names are 1.6 mm high.
+        Assert.Equal(1.6 / 0.3527777, Shapes(sheet).Single(Function(s) s.Name.StartsWith("TextBox") AndAlso s.TextFrame.Characters().Caption = "x").TextEffect.FontSize, 3)
         Assert.Equal({"A", "B", "C", "D", "E", "L1", "L2"}, Texts(sheet).Where(Function(t) t <> "x" AndAlso t <> "y").OrderBy(Function(t) t))
     End Sub
 

@@ -96,7 +96,7 @@ Public Class ToolsTests
 
     ''' <summary>The DXF file as its pairs of group code and value.</summary>
     Private Shared Function DxfPairs(file As String) As List(Of KeyValuePair(Of String, String))
-        Dim lines = IO.File.ReadAllLines(file, Text.Encoding.Default)
+        Dim lines = IO.File.ReadAllLines(file, Text.Encoding.GetEncoding(932))
         Return Enumerable.Range(0, lines.Length \ 2).Select(
             Function(i) New KeyValuePair(Of String, String)(lines(2 * i).Trim(), lines(2 * i + 1).Trim())).ToList()
     End Function
@@ -121,7 +121,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub DxfExportWritesTheDrawing()
-        Dim sheet = TwoDTests.Sheet2D("C24=", "D13=204", "D14=128", "E14=128", "F14=128", "M47=2", "G49=/END")
+        Dim sheet = TwoDTests.Sheet2D("N45=破線", "D13=204", "D14=128", "E14=128", "F14=128", "M47=2", "N47=鎖", "J48=図面名", "G49=/END")
         Invoke("IniSet_2D")
         Invoke("Calc_2D")
         Dim file = Path.Combine(SheetTests.EmptyFolder(), "drawing")
@@ -147,9 +147,16 @@ Public Class ToolsTests
         Assert.Equal(100.0, Val(lines(20)("11")), 9)
         Assert.Equal(0.0, Val(lines(20)("21")), 9)
         Dim circle = Entities(pairs, "CIRCLE").Single()
-        Assert.Equal({"LY2", "50", "50", "10"}, {"8", "10", "20", "40"}.Select(Function(c) circle(c)))
+        Assert.Equal({"LY2", "CENTER1", "50", "50", "10"}, {"8", "6", "10", "20", "40"}.Select(Function(c) circle(c)))
         Dim text = Entities(pairs, "TEXT").Single()
-        Assert.Equal({"97", "49", "2", "-30", "ABC"}, {"10", "20", "40", "50", "1"}.Select(Function(c) text(c)))
+        Assert.Equal({"97", "49", "2", "-30", "図面名"}, {"10", "20", "40", "50", "1"}.Select(Function(c) text(c)))
+
+        ' A cancelled or empty file name writes nothing.
+        Using answers As New Dialogs("")
+            Invoke("OutDxf")
+            Assert.Empty(answers.Messages)
+        End Using
+        Assert.False(IO.File.Exists(".dxf"))
     End Sub
 
 End Class
