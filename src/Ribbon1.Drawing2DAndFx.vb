@@ -18,8 +18,6 @@ Partial Public Class Ribbon1
     '
     Private Sub Dwg_2D()
         '
-        Dim wsA As Excel.Worksheet
-        '
         Dim i, j As Int32
         Dim Px(3), Py(3) As Double
         '
@@ -27,27 +25,26 @@ Partial Public Class Ribbon1
         '
         Try
 
-            wsA = CType(Globals.ThisWorkbook.Application.ActiveSheet, Excel.Worksheet)
             'Auto Scale 設定
             AutoScale()
             ' AutoScale must run first, since it replaces a zero scale with a computed one and a
             ' zero text size with 2.0.
-            cScale(1) = CType(Scale(1, 1), Single)
-            cScale(2) = CType(Scale(2, 1), Single)
+            cScale(1) = Scale(1, 1)
+            cScale(2) = Scale(2, 1)
             'A4サイズ 図面枠の設定
             v = 311.5 '297/2+2/2
             w = 235   '210/2+2/2{@420 Origin}
             ' mm are converted to points: v + Xo = 311.5 gives about 883.0 pt.
-            cUo = CType((v + Xo(iPss)) / Dtpp, Single)  'Xo~U(pt)
-            cVo = CType((w - Yo(iPss)) / Dtpp, Single)  'Yo~V(pt)
+            cUo = (v + Xo(iPss)) / Dtpp  'Xo~U(pt)
+            cVo = (w - Yo(iPss)) / Dtpp  'Yo~V(pt)
             'Corner Reg.Mark
-            RegA4_U(1, iPss) = CType(v / Dtpp, Single)         'Lower Left
+            RegA4_U(1, iPss) = v / Dtpp         'Lower Left
             ' The two marks are exactly 297 x 210 mm apart, about 841.9 x 595.3 pt.
-            RegA4_V(1, iPss) = CType((w - 210) / Dtpp, Single) 'Lower Left
-            RegA4_U(2, iPss) = CType((v + 297) / Dtpp, Single) 'Upper Right
-            RegA4_V(2, iPss) = CType(w / Dtpp, Single)         'Upper Right
+            RegA4_V(1, iPss) = (w - 210) / Dtpp 'Lower Left
+            RegA4_U(2, iPss) = (v + 297) / Dtpp 'Upper Right
+            RegA4_V(2, iPss) = w / Dtpp         'Upper Right
             '着色器メッシュの設定
-            cThk = CType(0.0001 * 1000 / Dtpp, Single)   'Drawing Line Thick
+            cThk = 0.0001 * 1000 / Dtpp   'Drawing Line Thick
             ' These axis values are set ahead of DwgAxis. The element loop below overwrites cThk
             ' and cCr.
             cCr(1) = 0
@@ -57,16 +54,16 @@ Partial Public Class Ribbon1
             For i = 1 To nElm_2D
                 'Set Element Color
                 If Thk_2D(i) = 0.0 Then
-                    cThk = CType(0.0001 * 1000 / Dtpp, Single)   'Drawing Line Thick
+                    cThk = 0.0001 * 1000 / Dtpp   'Drawing Line Thick
                 Else
-                    cThk = CType(Thk_2D(i) / Dtpp, Single)      'Drawing Line Thick
+                    cThk = Thk_2D(i) / Dtpp      'Drawing Line Thick
                 End If
                 ' Cor_2D holds an Object. Converting it must give an index within iRed's first
                 ' dimension; a non-numeric value throws into the Catch. Column 1 is the 2D
                 ' palette.
-                cCr(1) = iRed(CType(Cor_2D(i), Int32), 1)   'Red
-                cCr(2) = iGreen(CType(Cor_2D(i), Int32), 1) 'Green
-                cCr(3) = iBlue(CType(Cor_2D(i), Int32), 1)  'Blue
+                cCr(1) = iRed(Cor_2D(i), 1)   'Red
+                cCr(2) = iGreen(Cor_2D(i), 1) 'Green
+                cCr(3) = iBlue(Cor_2D(i), 1)  'Blue
                 ' Only the first character of the line kind is used. Blank means solid.
                 If LnKd_2D(i) <> "" Then
                     '入力されてる情報を実線代入
@@ -80,8 +77,8 @@ Partial Public Class Ribbon1
                 For j = 1 To 3
                     If iCon_2D(j, i) <> 0 Then
                         '**Coord.Store of Element from nth Point**
-                        Px(j) = PtX_2D(CType(iCon_2D(j, i), Int32))
-                        Py(j) = PtY_2D(CType(iCon_2D(j, i), Int32))
+                        Px(j) = PtX_2D(iCon_2D(j, i))
+                        Py(j) = PtY_2D(iCon_2D(j, i))
                     End If
                 Next j
                 ' Kinds are matched by exact text. Any other kind draws nothing but can still get
@@ -158,7 +155,7 @@ Partial Public Class Ribbon1
         Dim Px(4), Py(4) As Double
         Dim x, y As Double
         '
-        wsA = CType(Globals.ThisWorkbook.Application.ActiveSheet, Excel.Worksheet)
+        wsA = Globals.ThisWorkbook.Application.ActiveSheet
         'Initialize Scale of X-axis and Y-axis
         Sx1 = 0 : Sy1 = 0 : Sx2 = 0 : Sy2 = 0
 '=========================================================
@@ -180,8 +177,8 @@ Partial Public Class Ribbon1
                         ' of that element are not counted.
                         If iCon_2D(j, i) = 0 Then Exit For
                         '**Coord.Store of Element from nth Pt**
-                        x = PtX_2D(CType(iCon_2D(j, i), Int32))
-                        y = PtY_2D(CType(iCon_2D(j, i), Int32))
+                        x = PtX_2D(iCon_2D(j, i))
+                        y = PtY_2D(iCon_2D(j, i))
                         '**Store Max.&Min. Value of Coord**                          'Xmin, Ymin, Xmax, Ymax in Data
                         'Min. Value
                         If xMin > x Then xMin = x                                    'Xmin.
@@ -194,8 +191,8 @@ Partial Public Class Ribbon1
                     'Circumscribed Rectangle
                     For j = 1 To 4
                         '**Coord.Store of Element from nth Pt**
-                        x = PtX_2D(CType(iCon_2D(1, i), Int32)) + Px(j) * Rad_2D(i)
-                        y = PtY_2D(CType(iCon_2D(1, i), Int32)) + Py(j) * Rad_2D(i)
+                        x = PtX_2D(iCon_2D(1, i)) + Px(j) * Rad_2D(i)
+                        y = PtY_2D(iCon_2D(1, i)) + Py(j) * Rad_2D(i)
                         '**Store Max.&Min. Value of Coord**                          'Xmin, Ymin, Xmax, Ymax in Data
                         'Min. Value
                         If xMin > x Then xMin = x                                    'Xmin.
@@ -453,7 +450,7 @@ Partial Public Class Ribbon1
         Dim iRec, i, m0 As Int32
         '
         Try
-            wsA = CType(Globals.ThisWorkbook.Application.ActiveSheet, Excel.Worksheet)
+            wsA = Globals.ThisWorkbook.Application.ActiveSheet
             '
             '式データの入力　B:凡例の式　C:yのべき数　D:xの関数式(xはG列)　E:太さ　F:色番号
             For iRec = 44 To 53
@@ -526,7 +523,7 @@ Partial Public Class Ribbon1
         Dim LenX, LenY, D1, D2 As Double
         '
         Try
-            wsA = CType(Globals.ThisWorkbook.Application.ActiveSheet, Excel.Worksheet)
+            wsA = Globals.ThisWorkbook.Application.ActiveSheet
             '
             If nEq_Fx = 0 Then Exit Sub
             '
@@ -614,30 +611,30 @@ l_New:
             'Set Scale(2,iPss)      Set Scale(1,iPss)      Set Scalx        Set Scaly
             AutoScale()
             '
-            cScale(1) = CType(Scale(1, 2), Single)
-            cScale(2) = CType(Scale(2, 2), Single)
+            cScale(1) = Scale(1, 2)
+            cScale(2) = Scale(2, 2)
 '============================================================================================
 '****A4図面枠の設定で、Excelで印刷された場合に用紙の中央に白くなっている範囲に, A4用紙中央が来るような図面枠の設定****
             'A4サイズ 図面枠の設定
             'Set RegA4_U(i), RegA4_V(i),cScale, cUo, and cVo
             D1 = 230.0 '(@377 Origin).297/2+2/2{左下を原点とした場合の用紙中央のX座標}
             D2 = 234.0 '(@377 Origin).210/2+24/2{左下を原点とした場合の用紙中央のY座標}
-            cUo = CType((D1 + Xo(iPss)) / Dtpp, Single)  'Xo~U(pt)
-            cVo = CType((D2 - Yo(iPss)) / Dtpp, Single)  'Yo~V(pt)
+            cUo = (D1 + Xo(iPss)) / Dtpp  'Xo~U(pt)
+            cVo = (D2 - Yo(iPss)) / Dtpp  'Yo~V(pt)
             '
             'Corner Reg.Mark
-            RegA4_U(1, iPss) = CType(D1 / Dtpp, Single)         'Lower Left
-            RegA4_V(1, iPss) = CType((D2 - 210) / Dtpp, Single) 'Lower Left
-            RegA4_U(2, iPss) = CType((D1 + 297) / Dtpp, Single) 'Upper Right
-            RegA4_V(2, iPss) = CType(D2 / Dtpp, Single)         'Upper Right
+            RegA4_U(1, iPss) = D1 / Dtpp         'Lower Left
+            RegA4_V(1, iPss) = (D2 - 210) / Dtpp 'Lower Left
+            RegA4_U(2, iPss) = (D1 + 297) / Dtpp 'Upper Right
+            RegA4_V(2, iPss) = D2 / Dtpp         'Upper Right
 '============================================================================================
 '---Drawing Fx
             For i = 1 To nEq_Fx
                 'Set Line L/W
                 If Thk_Fx(i) = 0.0 Then
-                    cThk = CType(0.0001 * 1000 / Dtpp, Single)
+                    cThk = 0.0001 * 1000 / Dtpp
                 Else
-                    cThk = CType(Thk_Fx(i) / Dtpp, Single)
+                    cThk = Thk_Fx(i) / Dtpp
                 End If
                 cCr(1) = iRed(Cor_Fx(i), 2)   'Red
                 cCr(2) = iGreen(Cor_Fx(i), 2) 'Green
@@ -654,7 +651,7 @@ l_New:
             Py1(1) = 0.0
             Py1(2) = 0.0
             'Set Line L/W
-            cThk = CType(0.0001 * 1000 / Dtpp, Single)   '0.0001m x 1000 / Dtpp(m/pt)
+            cThk = 0.0001 * 1000 / Dtpp   '0.0001m x 1000 / Dtpp(m/pt)
             cCr(1) = 0 'Red
             cCr(2) = 0 'Green
             cCr(3) = 170 'Blue

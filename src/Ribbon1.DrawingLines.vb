@@ -35,7 +35,7 @@ Partial Public Class Ribbon1
         Try
 
             Dim MySheet As Excel.Worksheet
-            MySheet = CType(Globals.ThisWorkbook.Application.ActiveSheet, Excel.Worksheet)
+            MySheet = Globals.ThisWorkbook.Application.ActiveSheet
 
             '-----------------
             'ｺﾏﾝﾄﾞの実行処理
@@ -568,7 +568,7 @@ Partial Public Class Ribbon1
     Private Sub DwgLine(ByVal iE As Integer, ByRef X As Double(), ByRef Y As Double())
 
         Dim MySheet As Excel.Worksheet
-        MySheet = CType(Globals.ThisWorkbook.Application.ActiveSheet, Excel.Worksheet)
+        MySheet = Globals.ThisWorkbook.Application.ActiveSheet
 
         Dim iRg, m As Integer
         Dim xx As Single()
@@ -626,7 +626,7 @@ Partial Public Class Ribbon1
     Private Sub DwgPL(ByVal iE As Integer, ByRef X As Double(), ByRef Y As Double())
 
         Dim MySheet As Excel.Worksheet
-        MySheet = CType(Globals.ThisWorkbook.Application.ActiveSheet, Excel.Worksheet)
+        MySheet = Globals.ThisWorkbook.Application.ActiveSheet
 
         Dim iRg, m As Integer
         Dim xx As Single()
@@ -679,8 +679,8 @@ Partial Public Class Ribbon1
             m_c = (1.0# - m_a) * (1.0# + m_a)
             m_d = 0.5 * m_a * (1.0# + m_a)
 
-            xxi(2) = CSng(m_b * xr(1) + m_c * xr(2) + m_d * xr(3))
-            yyi(2) = CSng(m_b * xx(1) + m_c * xx(2) + m_d * xx(3))
+            xxi(2) = m_b * xr(1) + m_c * xr(2) + m_d * xr(3)
+            yyi(2) = m_b * xx(1) + m_c * xx(2) + m_d * xx(3)
 
             With MySheet.Shapes.AddLine(xxi(1), yyi(1), xxi(2), yyi(2))
 

@@ -294,10 +294,6 @@ Partial Public Class Ribbon1
         Dim jRec As Integer, m As Integer
         Dim Dx As Double, Dy As Double, Dt As Double
         Dim Xk(3) As Double, Yk(3) As Double
-        Dim SheetDat As Microsoft.Office.Interop.Excel.Worksheet
-        '
-        SheetDat = Globals.ThisWorkbook.Application.ActiveSheet
-
         '
         Try
 
@@ -395,9 +391,7 @@ Partial Public Class Ribbon1
         '
         Dim k As Integer, L As Integer
         Dim Dr As Double, Rx As Double, Ry As Double
-        Dim SheetDat As Microsoft.Office.Interop.Excel.Worksheet
         '
-        SheetDat = Globals.ThisWorkbook.Application.ActiveSheet
         '
         Try
             ' If the source is a copy row, L stays 0, no point is added, and the caller then

@@ -50,7 +50,7 @@ Partial Public Class Ribbon1
                 sItm = DropDownColor.SelectedItem.Label
                 ' Val reads the leading number of the label, so a label with no leading digits
                 ' gives 0 and nothing is changed.
-                iItm = CInt(Val(sItm))
+                iItm = Val(sItm)
                 If iItm = 0 Then
                     Exit Sub
                 End If
