@@ -401,7 +401,7 @@ Partial Public Class Ribbon1
             Regy(i) = 0.0   'Range of Y-axis Regime
         Next i
         ' Only equation rows 0 to 2 are cleared here.
-        For i = 0 To 2
+        For i = 0 To MaxEq_Fx
             Pwofn(i) = 0    'Power of Fx
             Cor_Fx(i) = 0   'Cor. of Fx
             Thk_Fx(i) = 0   'Thick of Fx
@@ -528,7 +528,7 @@ Partial Public Class Ribbon1
             If nEq_Fx = 0 Then Exit Sub
             '
             '----Generate data for Fx----
-            Dax = (Regx(2) - Regx(1)) / 500 '500divid(CellDataV segment)
+            Dax = (Regx(2) - Regx(1)) / MaxPt_Fx '500divid(CellDataV segment)
             For i = 1 To nEq_Fx
                 '----Detect max & min of V column----
                 'Initialize Max&Min
@@ -756,13 +756,13 @@ l_New:
         Next i
         nPt_Ln = 0 'Err.NumberOfPt as 0⇒Not KnownPattern of DataSheet
         ' Only entries 1 to 10 are cleared.
-        For i = 1 To 10
+        For i = 1 To MaxPt_Ln
             PtN_Ln(i) = ""
             PtX_Ln(i) = 0.0
             PtY_Ln(i) = 0.0
         Next i
         nLine_Ln = 0 'Err.NumberOfLines as 0⇒Not KnownPattern of DataSheet
-        For i = 1 To 10
+        For i = 1 To MaxLine_Ln
             LineN_Ln(i) = ""
             Thk_Ln(i) = 0.0
             Cor_Ln(i) = 0
@@ -771,7 +771,7 @@ l_New:
             iCon_Ln(2, i) = 0
         Next i
         nCmd_Ln = 0 'Err.NumberOfCommands as 0⇒Not KnownPattern of DataSheet
-        For i = 1 To 10
+        For i = 1 To MaxCmd_Ln
             iColCm(i) = 0       'ColNo of Commands sheet
             Cmd_Ln(i) = ""      'Lin.Command as 0⇒Not KnownPattern of DataSheet
             iCm1_Ln(i) = 0      'Lin.iCmmand as 0⇒Not KnownPattern of DataSheet

@@ -65,8 +65,8 @@ Partial Public Class Ribbon1
                                 ' point is reported at its own row, and reading stops without
                                 ' storing it.
                                 nPt_Ln = nPt_Ln + 1
-                                If nPt_Ln > 10 Then
-                                    OutCellErr(irow, 2, "点数が最大値　" & Str(10) & "　を超えました。")
+                                If nPt_Ln > MaxPt_Ln Then
+                                    OutCellErr(irow, 2, "点数が最大値　" & Str(MaxPt_Ln) & "　を超えました。")
                                     Exit Sub
                                 End If         '上限チェック
                                 PtN_Ln(nPt_Ln) = Buffer(1)
@@ -176,8 +176,8 @@ Partial Public Class Ribbon1
                             Else
                                 '線データの保存
                                 nLine_Ln = nLine_Ln + 1
-                                If nLine_Ln > 10 Then
-                                    OutCellErr(irow, 7, "線の数が最大値　" & Str(10) & "　を超えました。")
+                                If nLine_Ln > MaxLine_Ln Then
+                                    OutCellErr(irow, 7, "線の数が最大値　" & Str(MaxLine_Ln) & "　を超えました。")
                                     Exit Sub
                                 End If         '上限チェック
                                 LineN_Ln(nLine_Ln) = Buffer(1)

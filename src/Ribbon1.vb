@@ -117,11 +117,11 @@ Partial Public Class Ribbon1
     'This region is Members of Fx 
     Const MaxEq_Fx = 2 ' Maximum number of Equation
     Dim nEq_Fx As Integer   ' Number of Equation
-    Dim iRow_Fx(2) As Integer
-    Dim Pwofn(2) As Integer 'this variable takes 1,10,100...＝1,10,100.....という意味です。
-    Dim Cor_Fx(2) As Integer
+    Dim iRow_Fx(MaxEq_Fx) As Integer
+    Dim Pwofn(MaxEq_Fx) As Integer 'this variable takes 1,10,100...＝1,10,100.....という意味です。
+    Dim Cor_Fx(MaxEq_Fx) As Integer
     Dim Equation_Fx(MaxEq_Fx) As String   ' Equation(I) Number of equation specified.
-    Dim Thk_Fx(2) As Double
+    Dim Thk_Fx(MaxEq_Fx) As Double
     ''' <summary>
     ''' Each Fx point array holds (MaxEq_Fx + 1) × (MaxPt_Fx + 1) = 3 × 501 entries.
     ''' </summary>
