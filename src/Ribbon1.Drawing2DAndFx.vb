@@ -70,7 +70,7 @@ Partial Public Class Ribbon1
                     cLnKd = Left(LnKd_2D(i), 1) '実、破、鎖
                 Else
                     '入力されていない場合、実線として扱う
-                    cLnKd = ChrW(&H5B9F) '実
+                    cLnKd = "実"
                 End If
                 ' Px and Py are not cleared between elements, so a slot whose point index is 0
                 ' keeps the previous element's coordinate.
@@ -418,7 +418,7 @@ Partial Public Class Ribbon1
         cUo = 0.0          'U origin(pt)
         cVo = 0.0          'V origin(pt)
         cThk = 0.0         'Line L/W (pt)
-        cLnKd = ChrW(&H5B9F) '実
+        cLnKd = "実"
         For i = 1 To 3
             cCr(i) = 0          'Color Data in RGB
         Next i
@@ -639,7 +639,7 @@ l_New:
                 cCr(1) = iRed(Cor_Fx(i), 2)   'Red
                 cCr(2) = iGreen(Cor_Fx(i), 2) 'Green
                 cCr(3) = iBlue(Cor_Fx(i), 2)  'Blue
-                cLnKd = ChrW(&H5B9F) '実
+                cLnKd = "実"
                 DwgLineofFx(i)
                 DwgEquation(i)
             Next i
@@ -655,7 +655,7 @@ l_New:
             cCr(1) = 0 'Red
             cCr(2) = 0 'Green
             cCr(3) = 170 'Blue
-            cLnKd = ChrW(&H5B9F) '実
+            cLnKd = "実"
             '
             'Drawing
             Day = Scale(2, iPss) * Scale(1, iPss) 'Full Text w/d (=Sp x Sc)
@@ -772,7 +772,7 @@ l_New:
         Next i
         nCmd_Ln = 0 'Err.NumberOfCommands as 0⇒Not KnownPattern of DataSheet
         For i = 1 To MaxCmd_Ln
-            iColCm(i) = 0       'ColNo of Commands sheet
+            iRowCm(i) = 0       'RowNo of Commands sheet
             Cmd_Ln(i) = ""      'Lin.Command as 0⇒Not KnownPattern of DataSheet
             iCm1_Ln(i) = 0      'Lin.iCmmand as 0⇒Not KnownPattern of DataSheet
             iCm2_Ln(i) = 0      'Lin.iCmmand as 0⇒Not KnownPattern of DataSheet
@@ -794,7 +794,7 @@ l_New:
         cUo = 0.0          'U origin(pt)
         cVo = 0.0          'V origin(pt)
         cThk = 0.0         'Line L/W (pt)
-        cLnKd = ChrW(&H5B9F) '実
+        cLnKd = "実"
         For i = 1 To 3
             cCr(i) = 0 'Color Data in RGB
         Next i

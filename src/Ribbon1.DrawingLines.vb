@@ -61,8 +61,8 @@ Partial Public Class Ribbon1
                             iAPt_Ln(i) = 1
                             APtX_Ln(i) = Xa
                             APtY_Ln(i) = Ya
-                            MySheet.Cells(iColCm(i), 12) = Xa
-                            MySheet.Cells(iColCm(i), 13) = Ya
+                            MySheet.Cells(iRowCm(i), 12) = Xa
+                            MySheet.Cells(iRowCm(i), 13) = Ya
 
                             Call CalUnitL(XL(1), XL(2), YL(1), YL(2), Ux, Uy)
                             d = Ux * (Xa - XL(1)) + Uy * (Ya - YL(1))
@@ -200,15 +200,15 @@ Partial Public Class Ribbon1
                         If iCmd <> 0 Then
                             L_Xd = 0 : iLnPt_Ln(2, i) = 0
                             Call CalIntersection(XL, YL, iCmd, Xa, Ya)
-                            MySheet.Cells(iColCm(i), 12) = Xa
-                            MySheet.Cells(iColCm(i), 13) = Ya
+                            MySheet.Cells(iRowCm(i), 12) = Xa
+                            MySheet.Cells(iRowCm(i), 13) = Ya
                         Else
-                            MySheet.Cells(iColCm(i), 12) = ""
-                            MySheet.Cells(iColCm(i), 13) = ""
+                            MySheet.Cells(iRowCm(i), 12) = ""
+                            MySheet.Cells(iRowCm(i), 13) = ""
                         End If
 
-                        MySheet.Cells(iColCm(i), 14) = Lx
-                        MySheet.Cells(iColCm(i), 15) = L_Xd
+                        MySheet.Cells(iRowCm(i), 14) = Lx
+                        MySheet.Cells(iRowCm(i), 15) = L_Xd
 
                     Case "垂線"
                         ' For this command iCm1_Ln holds a point number, not a line number.
@@ -234,9 +234,9 @@ Partial Public Class Ribbon1
                             APtX_Ln(i) = Xa
                             APtY_Ln(i) = Ya
                             Leg_Ln(i) = Sqrt((Xa - A(1)) ^ 2 + (Ya - B(1)) ^ 2)
-                            MySheet.Cells(iColCm(i), 12) = Xa
-                            MySheet.Cells(iColCm(i), 13) = Ya
-                            MySheet.Cells(iColCm(i), 14) = Leg_Ln(i)
+                            MySheet.Cells(iRowCm(i), 12) = Xa
+                            MySheet.Cells(iRowCm(i), 13) = Ya
+                            MySheet.Cells(iRowCm(i), 14) = Leg_Ln(i)
 
                         Else
                             iAPt_Ln(i) = 0
@@ -282,9 +282,9 @@ Partial Public Class Ribbon1
                         APtY_Ln(i) = Ya
 
                         Dst_Ln(i) = Sqrt((Xa - XL(1)) ^ 2 + (Ya - YL(1)) ^ 2)
-                        MySheet.Cells(iColCm(i), 12) = Xa
-                        MySheet.Cells(iColCm(i), 13) = Ya
-                        MySheet.Cells(iColCm(i), 14) = Dst_Ln(i)
+                        MySheet.Cells(iRowCm(i), 12) = Xa
+                        MySheet.Cells(iRowCm(i), 13) = Ya
+                        MySheet.Cells(iRowCm(i), 14) = Dst_Ln(i)
 
                         ' The sign is applied after column 14 is written, so the cell always holds
                         ' the unsigned distance. t < 0 extends from the start, t ≥ 1 from the end,
@@ -571,11 +571,11 @@ Partial Public Class Ribbon1
         MySheet = Globals.ThisWorkbook.Application.ActiveSheet
 
         Dim iRg, m As Integer
-        Dim xx As Single()
+        Dim yr As Single()
 
         Dim xr As Single()
 
-        ReDim xx(2) : ReDim xr(2)
+        ReDim yr(2) : ReDim xr(2)
 
         ' A zero-length line writes an error to the DATA row of iE only when iPss is 1, and is
         ' never drawn.
@@ -592,20 +592,20 @@ Partial Public Class Ribbon1
             ' Drawing units are divided by the scale and then by Dtpp to give sheet points; y is
             ' subtracted because sheet coordinates grow downward.
             xr(m) = cUo + X(m) / cScale(1) / Dtpp
-            xx(m) = cVo - Y(m) / cScale(1) / Dtpp
+            yr(m) = cVo - Y(m) / cScale(1) / Dtpp
 
         Next
         ' The line is skipped when either end is outside the frame; it is not clipped.
-        Call JudgeRegion(xr(1), xx(1), iRg)
+        Call JudgeRegion(xr(1), yr(1), iRg)
         If iRg <> 0 Then
             Exit Sub        '外部領域の場合[iRg=1,2]
         End If
-        Call JudgeRegion(xr(2), xx(2), iRg)
+        Call JudgeRegion(xr(2), yr(2), iRg)
         If iRg <> 0 Then
             Exit Sub        '外部領域の場合[iRg=1,2]
         End If
 
-        With MySheet.Shapes.AddLine(xr(1), xx(1), xr(2), xx(2))
+        With MySheet.Shapes.AddLine(xr(1), yr(1), xr(2), yr(2))
             With .Line
                 .Weight = cThk
                 .ForeColor.RGB = RGB(cCr(1), cCr(2), cCr(3))
@@ -629,10 +629,10 @@ Partial Public Class Ribbon1
         MySheet = Globals.ThisWorkbook.Application.ActiveSheet
 
         Dim iRg, m As Integer
-        Dim xx As Single()
+        Dim yr As Single()
         Dim xr As Single()
         Dim m_a, m_b, m_c, m_d As Double
-        ReDim xx(3) : ReDim xr(3)
+        ReDim yr(3) : ReDim xr(3)
 
         ' Only three coinciding points are rejected; two equal points still draw a curve.
         If X(1) = X(2) And X(2) = X(3) And Y(1) = Y(2) And Y(2) = Y(3) Then
@@ -646,19 +646,19 @@ Partial Public Class Ribbon1
 
         For m = 1 To 3
             xr(m) = cUo + X(m) / cScale(1) / Dtpp
-            xx(m) = cVo - Y(m) / cScale(1) / Dtpp
+            yr(m) = cVo - Y(m) / cScale(1) / Dtpp
 
         Next
-        Call JudgeRegion(xr(1), xx(1), iRg)
+        Call JudgeRegion(xr(1), yr(1), iRg)
         If iRg <> 0 Then
             Exit Sub        '外部領域の場合[iRg=1,2]
         End If
-        Call JudgeRegion(xr(2), xx(2), iRg)
+        Call JudgeRegion(xr(2), yr(2), iRg)
         If iRg <> 0 Then
             Exit Sub        '外部領域の場合[iRg=1,2]
         End If
 
-        Call JudgeRegion(xr(3), xx(3), iRg)
+        Call JudgeRegion(xr(3), yr(3), iRg)
         If iRg <> 0 Then
             Exit Sub        '外部領域の場合[iRg=1,2]
         End If
@@ -666,7 +666,7 @@ Partial Public Class Ribbon1
         Dim xxi(3), yyi(3) As Single
 
         xxi(1) = xr(1)
-        yyi(1) = xx(1)
+        yyi(1) = yr(1)
 
 
         ' The curve is the quadratic through the three points at parameters -1, 0 and 1, with m_b,
@@ -680,7 +680,7 @@ Partial Public Class Ribbon1
             m_d = 0.5 * m_a * (1.0# + m_a)
 
             xxi(2) = m_b * xr(1) + m_c * xr(2) + m_d * xr(3)
-            yyi(2) = m_b * xx(1) + m_c * xx(2) + m_d * xx(3)
+            yyi(2) = m_b * yr(1) + m_c * yr(2) + m_d * yr(3)
 
             With MySheet.Shapes.AddLine(xxi(1), yyi(1), xxi(2), yyi(2))
 

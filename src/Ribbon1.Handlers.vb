@@ -341,7 +341,7 @@ Partial Public Class Ribbon1
     End Sub
 
     '計算シートの確認、初期設定とライセンス認証；続けて計算してよいときTrue
-    Private Function ChekSheet(ByVal strSheet As String, ByVal IniSetX As Action) As Boolean
+    Private Function CheckSheet(ByVal strSheet As String, ByVal IniSetX As Action) As Boolean
         Dim xlWS As Excel.Worksheet
 
         xlWS = Globals.ThisWorkbook.Application.ActiveSheet
@@ -358,7 +358,7 @@ Partial Public Class Ribbon1
 
     Private Sub Exec_2D()
         Try
-            If ChekSheet("計算シート2D", AddressOf IniSet_2D) Then Calc_2D()
+            If CheckSheet("計算シート2D", AddressOf IniSet_2D) Then Calc_2D()
         Catch ex As Exception
             MessageBox.Show("2Dの実行で予期しないエラーが発生しました。[" & ex.Message & "]")
         End Try
@@ -382,7 +382,7 @@ Partial Public Class Ribbon1
 
     Private Sub Exec_Fx()
         Try
-            If ChekSheet("計算シートFx", AddressOf IniSet_Fx) Then Calc_Fx()
+            If CheckSheet("計算シートFx", AddressOf IniSet_Fx) Then Calc_Fx()
         Catch ex As Exception
             MessageBox.Show("Fxの実行で予期しないエラーが発生しました。[" & ex.Message & "]")
         End Try
@@ -402,7 +402,7 @@ Partial Public Class Ribbon1
 
     Private Sub Exec_Lines()
         Try
-            If ChekSheet("計算シートLines", AddressOf IniSet_Lines) Then Calc_Lines()
+            If CheckSheet("計算シートLines", AddressOf IniSet_Lines) Then Calc_Lines()
         Catch ex As Exception
             MessageBox.Show("Linesの実行で予期しないエラーが発生しました。[" & ex.Message & "]")
         End Try

@@ -18,7 +18,7 @@ Partial Public Class Ribbon1
         Dim Buffer(3) As String        'セルのデータバッファ
         Dim iRow As Integer
         Dim iWk As Integer
-        Dim Out As Integer             '表示処理
+        Dim piErr As Integer           '処理前エラー件数
         Dim istr As Integer            '検索された点番号
         Try
             '座標計算入力シートの作成   
@@ -42,7 +42,7 @@ Partial Public Class Ribbon1
                         ' /END stops reading, so rows below it are ignored.
                         If UCase(StrConv(Buffer(1), vbNarrow)) = "/END" Then Exit Sub
                         '処理前エラー件数の保存
-                        Out = iErr
+                        piErr = iErr
 
                         ' Blank X or Y passes this check and is stored as 0, because Val("") is 0.
                         If Buffer(1) = "" Then OutCellErr(irow, 2, "点名を入力して下さい。 ")
@@ -53,14 +53,14 @@ Partial Public Class Ribbon1
                             OutCellErr(irow, 4, "数値を入力して下さい。 ")
                         End If
 
-                        If iErr = Out Then   'エラー数が増加しているか
+                        If iErr = piErr Then   'エラー数が増加しているか
                             '点名の検索
                             Call SearchPoint(nPt_Ln, PtN_Ln, Buffer(1), istr)
                             ' A nonzero result means the name is already stored, so the earlier
                             ' row keeps the name.
                             If istr <> 0 Then OutCellErr(irow, 2, "点名が重複しています。 ") 'エラー[点番号重複]
                             '点データの保存
-                            If iErr = Out Then  'エラーの増減をチェック
+                            If iErr = piErr Then  'エラーの増減をチェック
                                 ' The count is raised before the limit check. The eleventh valid
                                 ' point is reported at its own row, and reading stops without
                                 ' storing it.
@@ -94,7 +94,7 @@ Partial Public Class Ribbon1
         Dim Buffer(6) As String        'セルのデータバッファ
         Dim iRow As Integer
         Dim iWk As Integer
-        Dim Out As Integer             '表示処理
+        Dim piErr As Integer           '処理前エラー件数
         Dim istr As Integer            '検索された点番号
         Dim iPtNo(2) As Integer        '点番号
 
@@ -117,7 +117,7 @@ Partial Public Class Ribbon1
                     Else
                         If UCase(StrConv(Buffer(1), vbNarrow)) = "/END" Then Exit Sub
                         '処理前エラー件数の保存
-                        Out = iErr
+                        piErr = iErr
 
                         If Buffer(1) = "" Then OutCellErr(irow, 7, "線名を入力して下さい。 ")
                         '点１の検索
@@ -169,7 +169,7 @@ Partial Public Class Ribbon1
                             End If
                         End If
 
-                        If iErr = Out Then   'エラー数が増加しているか()
+                        If iErr = piErr Then   'エラー数が増加しているか()
                             Call SearchLine(nLine_Ln, LineN_Ln, Buffer(1), istr)
                             If istr <> 0 Then
                                 OutCellErr(irow, 7, "線の名称が重複しています。 ") 'エラー[線名重複]
@@ -210,7 +210,7 @@ Partial Public Class Ribbon1
         Dim Buffer(3) As String        'セルのデータバッファ
         Dim iRow As Integer
         Dim iWk As Integer
-        Dim Out As Integer             '表示処理
+        Dim piErr As Integer           '処理前エラー件数
         Dim istr As Integer            '検索された点登録番号
         Dim istr2 As Integer           '検索された点登録番号
 
@@ -235,7 +235,7 @@ Partial Public Class Ribbon1
                     Else
                         If UCase(StrConv(Buffer(1), vbNarrow)) = "/END" Then Exit Sub
                         '処理前エラー件数の保存
-                        Out = iErr
+                        piErr = iErr
 
                         If Buffer(1) = "" Then OutCellErr(irow, 7, "計算種別を入力して下さい。 ")
                         If Buffer(2) = "" Then OutCellErr(irow, 8, "名称1を入力して下さい。 ")
@@ -270,7 +270,7 @@ Partial Public Class Ribbon1
                                 OutCellErr(irow, 7, "計算種別が間違っています。 ")
                         End If
 
-                        If iErr = Out Then
+                        If iErr = piErr Then
                             ' Only 交点 and 線間隔 need two different lines. For 垂線 the two names refer
                             ' to a point and a line.
                             If (Buffer(1) = "交点" Or Buffer(1) = "線間隔") And iLnNo(1) = iLnNo(2) Then 'エラー[線の線１＝線２]
@@ -278,7 +278,7 @@ Partial Public Class Ribbon1
                             Else
                                 nCmd_Ln = nCmd_Ln + 1
                                 Cmd_Ln(nCmd_Ln) = Buffer(1)
-                                iColCm(nCmd_Ln) = irow
+                                iRowCm(nCmd_Ln) = irow
 
                                 If Buffer(1) = "交点" Or Buffer(1) = "線間隔" Then
                                     iCm1_Ln(nCmd_Ln) = iLnNo(1)

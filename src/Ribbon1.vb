@@ -118,7 +118,7 @@ Partial Public Class Ribbon1
     Const MaxEq_Fx = 2 ' Maximum number of Equation
     Dim nEq_Fx As Integer   ' Number of Equation
     Dim iRow_Fx(MaxEq_Fx) As Integer
-    Dim Pwofn(MaxEq_Fx) As Integer 'this variable takes 1,10,100...＝1,10,100.....という意味です。
+    Dim Pwofn(MaxEq_Fx) As Integer 'Power of y: 1 for y = f(x), 2 for y² = f(x)
     Dim Cor_Fx(MaxEq_Fx) As Integer
     Dim Equation_Fx(MaxEq_Fx) As String   ' Equation(I) Number of equation specified.
     Dim Thk_Fx(MaxEq_Fx) As Double
@@ -147,7 +147,7 @@ Partial Public Class Ribbon1
 
 
     Dim nCmd_Ln As Integer
-    Dim iColCm(MaxCmd_Ln) As Integer
+    Dim iRowCm(MaxCmd_Ln) As Integer
     Dim Cmd_Ln(MaxCmd_Ln) As String '  x,y,r,c,ex,ey,z,e,z   z should be define as "Z" (Capital)
     Dim iCm1_Ln(MaxCmd_Ln) As Integer ' Commandで一番早い期数
     Dim iCm2_Ln(MaxCmd_Ln) As Integer
