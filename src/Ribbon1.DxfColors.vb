@@ -9,7 +9,7 @@ Partial Public Class Ribbon1
     ''' </summary>
     Private Sub RGBdxfSet()
 
-        ''3.Set redRed green and blue for the color index
+        'Set red, green and blue for the color index
         Rdxf(1) = 255 : Gdxf(1) = 0 : Bdxf(1) = 0
         ' Indexes 1 to 9 are single fixed colours with no tint pairs; the block-of-ten pattern
         ' only starts at 10.

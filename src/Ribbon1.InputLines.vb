@@ -11,7 +11,7 @@ Partial Public Class Ribbon1
 
 #End Region
 
-#Region "[L-2]点データ入力"
+#Region "点データ入力"
     '#####点データを読み込む#####
     Private Sub InPoint_Lines()
         Dim ANgSht As Excel.Worksheet  '座標計算入力シート
@@ -87,7 +87,7 @@ Partial Public Class Ribbon1
     End Sub
 #End Region
 
-#Region "[L-3]線データ入力"
+#Region "線データ入力"
     '#####線データを読み込む#####
     Private Sub InLines_Lines()
         Dim ANgSht As Excel.Worksheet  '座標計算入力シート
@@ -203,7 +203,7 @@ Partial Public Class Ribbon1
 #End Region
 
 
-#Region "[L-4]計算データ入力"
+#Region "計算データ入力"
     '#####計算データを読み込む#####
     Private Sub InCmd_Lines()
         Dim ANgSht As Excel.Worksheet  '座標計算入力シート
